@@ -118,6 +118,7 @@ namespace MyWinAppTester {
 
         private void button1_Click(object sender, System.EventArgs e) {
             testAssembly = System.Reflection.Assembly.LoadFrom(
+                System.Environment.GetEnvironmentVariable("MYWINAPP_PATH") ??
                 "C:\\MSDN\\MyWinApp\\bin\\Debug\\MyWinApp.exe");
             System.Type type = testAssembly.GetType("MyWinApp.Form1");
             testForm = (System.Windows.Forms.Form)testAssembly.CreateInstance(type.FullName);
