@@ -39,7 +39,6 @@ namespace AppTests
             string source = File.ReadAllText(Path.Combine(folder, "clsTestThisOne.cs"));
             Assert.Contains("namespace ClassForTesting", source);
             Assert.Contains("ClassForTesting.clsTestThisOne _clsTestThisOne;", source);
-            Assert.Contains("GetNameAddress(", source);
             foreach (MethodInfo method in typeof(clsTestThisOne).GetMethods(BindingFlags.DeclaredOnly | BindingFlags.Public | BindingFlags.Instance))
                 Assert.Contains(" " + method.Name + "(", source);
         }
