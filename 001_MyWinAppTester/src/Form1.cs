@@ -1,8 +1,9 @@
 /*
  * Drives another Windows Forms application through reflection. LaunchApp loads its assembly,
- * creates its main form and runs that form's message loop on a thread-pool thread. The other
- * buttons then call that form's handlers and read its controls by name through the shared testForm
- * and flags. LaunchApp must be clicked first, since the other buttons use testForm.
+ * creates its main form and runs that form's message loop on an STA thread of its own. The other
+ * buttons then call that form's handlers and read its controls by name, on that thread, through
+ * the shared testForm and flags. LaunchApp must be clicked first, since the other buttons use
+ * testForm.
  */
 namespace MyWinAppTester {
     public class Form1 : System.Windows.Forms.Form {
@@ -91,14 +92,14 @@ namespace MyWinAppTester {
             System.Windows.Forms.Application.Run((System.Windows.Forms.Form)state);
 
         /// <summary>
-        /// The lookup uses the name alone. An unknown name makes GetMethod return null, so Invoke
-        /// then throws NullReferenceException, and overloads sharing the name throw
-        /// AmbiguousMatchException.
+        /// The lookup uses the name alone. An unknown name makes GetMethod return null, so binding
+        /// the call to it then throws ArgumentException, and overloads sharing the name throw
+        /// AmbiguousMatchException. The call runs on the target form's thread.
         /// </summary>
         private void InvokeMethod(object obj, string methodName, params object[] parms) {
             System.Type objType = obj.GetType();
             System.Reflection.MethodInfo methodInfo = objType.GetMethod(methodName, flags);
-            methodInfo.Invoke(obj, parms);
+            testForm.Invoke(new System.Func<object, object[], object>(methodInfo.Invoke), obj, parms);
         }
 
         private object GetField(object obj, string fieldName) {
@@ -113,7 +114,7 @@ namespace MyWinAppTester {
         private object GetProperty(object obj, string propertyName) {
             System.Type objType = obj.GetType();
             System.Reflection.PropertyInfo propertyInfo = objType.GetProperty(propertyName, flags);
-            return propertyInfo.GetValue(obj, new object[] {});
+            return testForm.Invoke(new System.Func<object, object[], object>(propertyInfo.GetValue), obj, new object[] {});
         }
 
         private void button1_Click(object sender, System.EventArgs e) {
@@ -122,9 +123,12 @@ namespace MyWinAppTester {
                 "C:\\MSDN\\MyWinApp\\bin\\Debug\\MyWinApp.exe");
             System.Type type = testAssembly.GetType("MyWinApp.Form1");
             testForm = (System.Windows.Forms.Form)testAssembly.CreateInstance(type.FullName);
-            // Queued so that the target's Application.Run does not block this form's UI thread.
-            System.Threading.ThreadPool.QueueUserWorkItem(
-                new System.Threading.WaitCallback(RunApp), testForm);
+            // Started on its own thread so that the target's Application.Run does not block this
+            // form's UI thread; as a background thread it ends when this program does.
+            System.Threading.Thread thread = new System.Threading.Thread(RunApp);
+            thread.SetApartmentState(System.Threading.ApartmentState.STA);
+            thread.IsBackground = true;
+            thread.Start(testForm);
         }
 
         private void button2_Click(object sender, System.EventArgs e) {

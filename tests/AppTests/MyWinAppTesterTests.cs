@@ -18,8 +18,9 @@ namespace AppTests
         static void Click(Form1 tester, string handler) =>
             typeof(Form1).GetMethod(handler, Private).Invoke(tester, new object[] { tester, EventArgs.Empty });
 
-        // Clicks LaunchApp with MYWINAPP_PATH at the stub built beside the tests, runs the job,
-        // then closes the launched form on its own thread so its message loop ends.
+        // Clicks LaunchApp with MYWINAPP_PATH at the stub built beside the tests, waits for its
+        // window as a user does, runs the job with cross-thread control access refused, then
+        // closes the launched form on its own thread so its message loop ends.
         static void WithLaunchedApp(Action<Form1, Form> job)
         {
             Environment.SetEnvironmentVariable("MYWINAPP_PATH", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MyWinApp.exe"));
@@ -27,14 +28,16 @@ namespace AppTests
             {
                 Click(tester, "button1_Click");
                 var launched = (Form)Field(tester, "testForm");
+                while (!launched.InvokeRequired)
+                    Thread.Sleep(50);
+                Control.CheckForIllegalCrossThreadCalls = true;
                 try
                 {
                     job(tester, launched);
                 }
                 finally
                 {
-                    while (!launched.IsHandleCreated)
-                        Thread.Sleep(50);
+                    Control.CheckForIllegalCrossThreadCalls = false;
                     launched.Invoke(new MethodInvoker(launched.Close));
                 }
             }
