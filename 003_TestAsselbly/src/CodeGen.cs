@@ -1,8 +1,8 @@
 /*
  * Reads a compiled library given on the command line and writes one C# source file per type it
- * defines, into the current directory. Main loads the library and passes each type to
- * GenerateDelegator, which builds a CodeDom tree for a same-named wrapper class and prints it with
- * the C# code provider.
+ * defines with a public parameterless constructor, into the current directory. Main loads the
+ * library and passes each type to GenerateDelegator, which builds a CodeDom tree for a same-named
+ * wrapper class in the global namespace and prints it with the C# code provider.
  */
 using System.CodeDom;
 using System.CodeDom.Compiler;
@@ -25,7 +25,7 @@ namespace TestAsselbly
     {
 
       // load the assembly given as a command line argument
-      // and write one <TypeName>.cs file per type
+      // and write one <TypeName>.cs file per type that it can create
 
       string[] args = System.Environment.GetCommandLineArgs();
       // GetCommandLineArgs puts the program path at index 0, so the library path is at index 1.
@@ -45,7 +45,7 @@ namespace TestAsselbly
     {
 
       CodeCompileUnit ccu = new CodeCompileUnit(); 
-      CodeNamespace sourceNS = new CodeNamespace(t.Namespace);
+      CodeNamespace sourceNS = new CodeNamespace();
       sourceNS.Imports.Add(new CodeNamespaceImport("System.Web.Services")); 
       ccu.Namespaces.Add(sourceNS);
 
@@ -56,13 +56,14 @@ namespace TestAsselbly
 
       CodeConstructor constructor = new CodeConstructor();
       constructor.Attributes = MemberAttributes.Public;
-      // GetConstructor returns null for a type with no public parameterless constructor, so this
-      // line throws and ends Main before any later types are written.
+      // A type with no public parameterless constructor, such as an interface or abstract class,
+      // can't be created by the wrapper, so it gets no file and the next type is written.
+      if (t.GetConstructor(System.Type.EmptyTypes) == null) return;
       constructor.Name = t.GetConstructor(System.Type.EmptyTypes).Name;
       CodeFieldReferenceExpression fieldRef = new CodeFieldReferenceExpression(new CodeThisReferenceExpression(), privateServiceObject.Name);
 
       // Add code to constructor: "_StocksService = new StocksService();"
-      CodeObjectCreateExpression objectCreate = new CodeObjectCreateExpression(t.Name);
+      CodeObjectCreateExpression objectCreate = new CodeObjectCreateExpression(t);
       CodeAssignStatement assignStatement = new CodeAssignStatement(fieldRef, objectCreate);
       constructor.Statements.Add(assignStatement);
 
@@ -75,12 +76,21 @@ namespace TestAsselbly
       {
         CodeMemberMethod metnet = new CodeMemberMethod();
         metnet.Name = method.Name;
+        metnet.Attributes = MemberAttributes.Public | MemberAttributes.Final;
         // FullName writes a qualified name such as System.String, so no extra using directive is
         // needed.
         metnet.ReturnType = new CodeTypeReference(method.ReturnType.FullName);
+        // The body forwards the call and its arguments to the wrapped object.
+        CodeMethodInvokeExpression call = new CodeMethodInvokeExpression(fieldRef, method.Name);
         ParameterInfo[] paraminfos = method.GetParameters();
-        foreach (ParameterInfo paraminfo in paraminfos)
+        foreach (ParameterInfo paraminfo in paraminfos) {
           metnet.Parameters.Add(new CodeParameterDeclarationExpression( paraminfo.ParameterType, paraminfo.Name ));
+          call.Parameters.Add(new CodeArgumentReferenceExpression(paraminfo.Name));
+        }
+        if (method.ReturnType == typeof(void))
+          metnet.Statements.Add(call);
+        else
+          metnet.Statements.Add(new CodeMethodReturnStatement(call));
 
         serviceType.Members.Add(metnet);
       }

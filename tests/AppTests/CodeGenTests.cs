@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using ClassForTesting;
 using Xunit;
@@ -37,10 +38,29 @@ namespace AppTests
             RunCodeGen("\"" + Path.Combine(BinDir, "ClassForTesting.dll") + "\"", out string folder);
 
             string source = File.ReadAllText(Path.Combine(folder, "clsTestThisOne.cs"));
-            Assert.Contains("namespace ClassForTesting", source);
+            // The wrapper sits outside the wrapped type's namespace, so it creates that type and
+            // not itself.
+            Assert.DoesNotContain("namespace ClassForTesting", source);
             Assert.Contains("ClassForTesting.clsTestThisOne _clsTestThisOne;", source);
+            Assert.Contains("this._clsTestThisOne = new ClassForTesting.clsTestThisOne();", source);
             foreach (MethodInfo method in typeof(clsTestThisOne).GetMethods(BindingFlags.DeclaredOnly | BindingFlags.Public | BindingFlags.Instance))
-                Assert.Contains(" " + method.Name + "(", source);
+                Assert.Contains("this._clsTestThisOne." + method.Name + "(", source);
+            Assert.Contains("public string GetNameAddress() {", source);
+            Assert.Contains("return this._clsTestThisOne.GetNameAddress();", source);
+            Assert.Contains("this._clsTestThisOne.set_Name(value);", source);
+        }
+
+        [Fact]
+        public void SkipsATypeItCannotCreateAndWritesTheNextOne()
+        {
+            string library = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".dll");
+            var parameters = new System.CodeDom.Compiler.CompilerParameters { OutputAssembly = library };
+            new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(parameters,
+                "namespace Shapes { public interface IShape { } public class Circle { } }");
+
+            RunCodeGen("\"" + library + "\"", out string folder);
+
+            Assert.Equal(new[] { "Circle.cs" }, Directory.GetFiles(folder).Select(Path.GetFileName));
         }
 
         [Fact]
