@@ -122,8 +122,8 @@ Module GenRoutines
 
 				sInvokeScript &= String.Concat(vbTab, "Catch Exc as Exception", vbCrLf)
 				' Any exception from the wrapped call is replaced by a new Exception with the
-				' message "Error in " and Exc.InnerException as its inner exception.
-				sInvokeScript &= String.Concat(vbTab, vbTab, "Throw New Exception(""Error in "", Exc.InnerException)", vbCrLf)
+				' message "Error in " and Exc as its inner exception.
+				sInvokeScript &= String.Concat(vbTab, vbTab, "Throw New Exception(""Error in "", Exc)", vbCrLf)
 				sInvokeScript &= String.Concat(vbTab, "End Try") & vbCrLf & vbCrLf
 				If ReturningValue = True Then
 					' The return sits after End Try, so it runs only when the call did not throw.
