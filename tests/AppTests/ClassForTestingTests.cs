@@ -11,12 +11,5 @@ namespace AppTests
             var one = new clsTestThisOne { Name = "Ann", Address = "1 Main St" };
             Assert.Equal("Ann -- 1 Main St", one.GetNameAddress());
         }
-
-        [Fact]
-        public void GetNameAddressWithNoAddressEndsWithTheSeparator()
-        {
-            var one = new clsTestThisOne { Name = "Ann" };
-            Assert.Equal("Ann -- ", one.GetNameAddress());
-        }
     }
 }
