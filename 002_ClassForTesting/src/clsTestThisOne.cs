@@ -28,10 +28,9 @@ namespace ClassForTesting
 
         public string GetNameAddress()
         {
-            clsTestThisOne localclsTestThisOne = this;
             // String concatenation treats null as empty, so Name "Ann" with no Address set gives
             // "Ann -- ".
-            return localclsTestThisOne.Name + " -- " + localclsTestThisOne.Address;
+            return Name + " -- " + Address;
         }
     }
 }
