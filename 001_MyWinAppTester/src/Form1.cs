@@ -135,7 +135,7 @@ namespace MyWinAppTester {
             // Passes this form as sender with empty EventArgs, which matches the EventHandler
             // signature.
             object[] parms = new object[] {this, new System.EventArgs()};
-            string methodName = textBox1.Text.ToString();
+            string methodName = textBox1.Text;
             InvokeMethod(testForm, methodName, parms);
         }
 

@@ -41,7 +41,7 @@ Module GenRoutines
 		Dim sObjectName As String
 		sObjectName = "o" & t.Name
 		Dim sFullObjectName As String
-		sFullObjectName = t.AssemblyQualifiedName.ToString
+		sFullObjectName = t.AssemblyQualifiedName
 		Dim iPos As Integer
 		' The assembly-qualified name is cut at its first comma to keep only the namespace and
 		' type, so "Shapes.Circle, Shapes" becomes "Shapes.Circle".
