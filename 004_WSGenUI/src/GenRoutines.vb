@@ -54,7 +54,6 @@ Module GenRoutines
 		returnstring &= "End Sub" & vbCrLf
 		returnstring &= vbCrLf
 		Dim sParameterList As String
-		Dim cInfo As ConstructorInfo
 		Dim meth As MethodInfo
 		Dim param As ParameterInfo
 		Dim first As Boolean
