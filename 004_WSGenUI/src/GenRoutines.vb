@@ -109,7 +109,7 @@ Module GenRoutines
 					sInvokeScript &= param.Name
 					If sParameterList <> "" Then
 						first = True
-						returnstring &= String.Concat(sParameterList)
+						returnstring &= sParameterList
 					End If
 				Next
 				If ReturningValue = False Then
@@ -130,13 +130,13 @@ Module GenRoutines
 				End If
 				returnstring &= String.Concat(sInvokeScript, vbCrLf)
 				If ReturningValue = False Then
-					returnstring &= String.Concat("End Sub" & vbCrLf & vbCrLf)
+					returnstring &= "End Sub" & vbCrLf & vbCrLf
 				Else
-					returnstring &= String.Concat("End Function" & vbCrLf & vbCrLf)
+					returnstring &= "End Function" & vbCrLf & vbCrLf
 				End If
 			End If
 		Next meth
-		returnstring &= String.Concat(vbCrLf & vbCrLf)
+		returnstring &= vbCrLf & vbCrLf
 		returnstring &= "End Class" & vbCrLf
 
 		Return returnstring
