@@ -33,7 +33,7 @@ Module GenRoutines
 
 		Dim returnstring As String
 		returnstring = "Imports System.Web.Services" & vbCrLf
-		returnstring &= "<WebService(Namespace:=""http://mycouri.org/"")> _" & vbCrLf
+		returnstring &= "<WebService(Namespace:=""" & localURI & """)> _" & vbCrLf
 		returnstring &= String.Concat("Public Class ", t.Name, vbCrLf)
 
 		returnstring &= String.Concat(vbTab, "Inherits System.Web.Services.WebService", vbCrLf & vbCrLf)
