@@ -74,25 +74,25 @@ namespace TestAsselbly
       MethodInfo[] methods = t.GetMethods(BindingFlags.DeclaredOnly | BindingFlags.Public | BindingFlags.Instance | BindingFlags.InvokeMethod);
       foreach ( MethodInfo method in methods )
       {
-        CodeMemberMethod metnet = new CodeMemberMethod();
-        metnet.Name = method.Name;
-        metnet.Attributes = MemberAttributes.Public | MemberAttributes.Final;
+        CodeMemberMethod memberMethod = new CodeMemberMethod();
+        memberMethod.Name = method.Name;
+        memberMethod.Attributes = MemberAttributes.Public | MemberAttributes.Final;
         // FullName writes a qualified name such as System.String, so no extra using directive is
         // needed.
-        metnet.ReturnType = new CodeTypeReference(method.ReturnType.FullName);
+        memberMethod.ReturnType = new CodeTypeReference(method.ReturnType.FullName);
         // The body forwards the call and its arguments to the wrapped object.
         CodeMethodInvokeExpression call = new CodeMethodInvokeExpression(fieldRef, method.Name);
         ParameterInfo[] paraminfos = method.GetParameters();
         foreach (ParameterInfo paraminfo in paraminfos) {
-          metnet.Parameters.Add(new CodeParameterDeclarationExpression( paraminfo.ParameterType, paraminfo.Name ));
+          memberMethod.Parameters.Add(new CodeParameterDeclarationExpression( paraminfo.ParameterType, paraminfo.Name ));
           call.Parameters.Add(new CodeArgumentReferenceExpression(paraminfo.Name));
         }
         if (method.ReturnType == typeof(void))
-          metnet.Statements.Add(call);
+          memberMethod.Statements.Add(call);
         else
-          metnet.Statements.Add(new CodeMethodReturnStatement(call));
+          memberMethod.Statements.Add(new CodeMethodReturnStatement(call));
 
-        serviceType.Members.Add(metnet);
+        serviceType.Members.Add(memberMethod);
       }
 
       sourceNS.Types.Add(serviceType);
